@@ -1,0 +1,18 @@
+''' <summary>
+''' What the debug log tells of the machine at its start.
+''' </summary>
+Public Class DetectFramework
+
+    Public Shared ReadOnly Property WindowsPath() As String
+        Get
+            Return Environment.GetFolderPath(Environment.SpecialFolder.Windows)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property FrameworkVersion() As String
+        Get
+            Return Environment.Version.ToString()
+        End Get
+    End Property
+
+End Class
