@@ -52,6 +52,11 @@ Public Class scaleScreen
     Private gridType() As gridParameters
     Private gridKey As Integer
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        refreshScale()
+    End Sub
 
     ''' <summary>
     ''' Left empty so the background is never erased before OnPaint. DrawForm covers the whole
@@ -65,8 +70,7 @@ Public Class scaleScreen
     End Sub
 
     ''' <summary>
-    ''' gridType is filled only here, so this must run before the first paint, or gridType(gridKey)
-    ''' fails in DrawForm.
+    ''' gridType is filled only here. Sub New runs it, so the first paint finds the grid.
     ''' </summary>
     Public Sub refreshScale()
         inizializeGridType()
