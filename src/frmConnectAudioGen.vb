@@ -28,7 +28,7 @@ Public Class frmConnectAudioGen
             lblMessage.Text = "Audio Generator not found."
             myStatus = 0
             Thread.Sleep(1000)
-            Me.Visible = False
+            Me.DialogResult = DialogResult.Cancel
         Else
             If testFwVersion() = True Then
                 lblMessage.Text = "Audio Generator found."
@@ -290,9 +290,10 @@ Public Class frmConnectAudioGen
 
     Private Sub tmrVisible_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrVisible.Tick
 
-        ' One-shot: hides the window one second after a board was found.
+        ' One-shot: hides the window one second after a board was found. Ending the modal dialog
+        ' through DialogResult hides it and enables the other forms again, under Mono too.
         tmrVisible.Enabled = False
-        Me.Visible = False
+        Me.DialogResult = DialogResult.OK
     End Sub
     Private Sub tmrConnect_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrConnect.Tick
 
