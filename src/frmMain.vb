@@ -500,9 +500,14 @@ Public Class frmMain
 
     Private Sub mnuUserGuide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUserGuide.Click
         ' The guide is expected in the folder of the executable.
-        Dim tmpFileName As String = Application.StartupPath & "\" & "Audio Generator User Guide.pdf"
+        Dim tmpFileName As String = IO.Path.Combine(Application.StartupPath, "Audio Generator User Guide.pdf")
         If System.IO.File.Exists(tmpFileName) = True Then
-            System.Diagnostics.Process.Start(tmpFileName)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono's Process.Start can't open a document: the desktop's opener does.
+                System.Diagnostics.Process.Start("xdg-open", """" & tmpFileName & """")
+            Else
+                System.Diagnostics.Process.Start(tmpFileName)
+            End If
         Else
             logMsg(3, "User Guide not found." + vbCrLf + "[" + tmpFileName + "]")
             MsgBox("User Manual not found." + vbCrLf + "[" + tmpFileName + "]", MsgBoxStyle.Exclamation, "Audio Generator")
@@ -607,7 +612,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
-        Array.Clear(dataTable, 0, ASSE_X)
+        Array.Clear(dataTable, 0, ASSE_X + 1)
         PanelData1.Refresh()
     End Sub
 
