@@ -1,0 +1,133 @@
+Imports System.Linq
+Imports System.Reflection
+
+<Assembly: Apartment(Threading.ApartmentState.STA)>
+
+''' <summary>
+''' Starts and closes the program's forms as the program joins them (its default instances), and
+''' answers the modal windows that its jobs open, as a user does.
+''' </summary>
+Module Program
+
+    Private Const HIDDEN As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ReadOnly Property Forms() As AudioGenerator.My.MyProject.MyForms
+        Get
+            Return AudioGenerator.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Removes every setting of the program, as on a new user's machine.
+    ''' </summary>
+    Sub ResetSettings()
+        reg.registryKeyValue = REGISTRY_KEY
+        reg.registryDelete(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the main window as My.Application does; its Load runs the connect dialog first.
+    ''' </summary>
+    Function StartMain() As frmMain
+        Forms.frmMain.Show()
+        Application.DoEvents()
+        Return Forms.frmMain
+    End Function
+
+    ''' <summary>
+    ''' Disposes every form of the program, so that the next test starts it anew.
+    ''' </summary>
+    Sub CloseAll()
+        Forms.frmTestCommand = Nothing
+        Forms.frmAbout = Nothing
+        Forms.frmLog = Nothing
+        Forms.frmMain = Nothing
+        Forms.frmConnectAudioGen = Nothing
+        Environment.SetEnvironmentVariable("AUDIOGEN_NO_BOARD", Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the message loop until done holds, for 5 seconds at the most.
+    ''' </summary>
+    Function WaitFor(ByVal done As Func(Of Boolean)) As Boolean
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            If done() Then Return True
+            Threading.Thread.Sleep(10)
+        Loop While clock.ElapsedMilliseconds < 5000
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Runs job and answers each modal window that it opens, in turn, with answers (closing those
+    ''' beyond them, or given as Nothing). Returns the windows answered.
+    ''' </summary>
+    Function AnswerModals(ByVal job As Action, ByVal ParamArray answers() As Action(Of Form)) As List(Of Form)
+        Dim shown As New List(Of Form)
+        Dim watch As New Timer With {.Interval = 50}
+        AddHandler watch.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.Modal AndAlso f.Visible AndAlso Not shown.Contains(f) Then
+                                           shown.Add(f)
+                                           Dim answer As Action(Of Form) = If(shown.Count > answers.Length, Nothing, answers(shown.Count - 1))
+                                           If answer Is Nothing Then f.Close() Else answer(f)
+                                       End If
+                                   Next
+                               End Sub
+        watch.Start()
+        job()
+        watch.Stop()
+        Return shown
+    End Function
+
+    ''' <summary>
+    ''' The text of a message box that AnswerModal returned.
+    ''' </summary>
+    Function BoxText(ByVal box As Form) As String
+        Return box.GetType().GetField("msgbox_text", HIDDEN).GetValue(box)
+    End Function
+
+    ''' <summary>
+    ''' Answers a file dialog with path, as a user types it and presses Open or Save.
+    ''' </summary>
+    Function Choose(ByVal dialog As FileDialog, ByVal path As String) As Action(Of Form)
+        Return Sub(f)
+                   CType(GetType(FileDialog).GetField("fileNameComboBox", HIDDEN).GetValue(dialog), ComboBox).Text = path
+                   CType(GetType(FileDialog).GetField("openSaveButton", HIDDEN).GetValue(dialog), Button).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Clicks a control as a user does: a check box toggles, then Click is raised.
+    ''' </summary>
+    Sub Click(ByVal target As Control)
+        GetType(Control).GetMethod("OnClick", HIDDEN).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Hands a mouse event (Down, Move or Up) to a control, as Windows Forms does.
+    ''' </summary>
+    Sub Mouse(ByVal target As Control, ByVal what As String, ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod("OnMouse" & what, HIDDEN).Invoke(target, {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>
+    ''' Presses (keydown) or releases (keyup) Shift on a window, as the X server tells Mono.
+    ''' </summary>
+    Sub Shift(ByVal window As Control, ByVal action As String)
+        Process.Start("xdotool", action & " --window " & window.Handle.ToInt64 & " shift").WaitForExit()
+        WaitFor(Function() My.Computer.Keyboard.ShiftKeyDown = (action = "keydown"))
+    End Sub
+
+    ''' <summary>
+    ''' The graph of the main window, as it is drawn now.
+    ''' </summary>
+    Function Graph(ByVal main As frmMain) As Bitmap
+        Dim screen As Control = main.PanelData1.Controls("ScaleScreen1")
+        Dim picture As New Bitmap(screen.Width, screen.Height)
+        screen.DrawToBitmap(picture, New Rectangle(0, 0, screen.Width, screen.Height))
+        Return picture
+    End Function
+
+End Module
