@@ -187,38 +187,19 @@ Public Class MainWindowTests
     End Sub
 
     <Test> Public Sub ASecondStartSaysAnotherInstanceRunsAndQuits()
-        ' Started as the README starts it: Mono under the program's name, which the process takes.
-        Dim folder As String = TestContext.CurrentContext.TestDirectory
-        Dim launcher As String = IO.Path.Combine(folder, "AudioGenerator")
-        IO.File.Copy("/usr/bin/mono-sgen", launcher, True)
-        Dim start As New ProcessStartInfo(launcher, "AudioGenerator.exe") With {.WorkingDirectory = folder, .UseShellExecute = False}
-        Dim first As Process = Process.Start(start)
+        Dim first As Process = Launch()
         Try
             Assert.IsNotEmpty(FindWindow("^Audio Generator$"), "the first start")
-            Dim second As Process = Process.Start(start)
+            Dim second As Process = Launch()
             Dim box As String = FindWindow("^Already Running \[AudioGenerator\]$")
             Assert.IsNotEmpty(box)
-            Process.Start("xdotool", "key --window " & box & " Return").WaitForExit()
+            Xdotool("key --window " & box & " Return")
             Assert.IsTrue(second.WaitForExit(10000), "the second start quits")
             Assert.IsFalse(first.HasExited)
         Finally
             first.Kill()
         End Try
     End Sub
-
-    ''' <summary>
-    ''' The first X window whose title matches pattern, waiting 20 seconds at the most.
-    ''' </summary>
-    Private Function FindWindow(ByVal pattern As String) As String
-        For i As Integer = 1 To 40
-            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name """ & pattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim found As String = search.StandardOutput.ReadLine()
-            search.WaitForExit()
-            If found <> "" Then Return found
-            Threading.Thread.Sleep(500)
-        Next
-        Return ""
-    End Function
 
     <Test> Public Sub AnotherSettingsVersionWipesTheSettings()
         reg.registryWrite("Main", "Version", "00.90")

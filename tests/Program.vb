@@ -121,6 +121,37 @@ Module Program
     End Sub
 
     ''' <summary>
+    ''' Starts the program as the README does: Mono under the program's name, in the build folder.
+    ''' A folder given goes first on its PATH.
+    ''' </summary>
+    Function Launch(Optional ByVal pathFirst As String = Nothing) As Process
+        Dim folder As String = TestContext.CurrentContext.TestDirectory
+        Dim launcher As String = IO.Path.Combine(folder, "AudioGenerator")
+        If Not IO.File.Exists(launcher) Then IO.File.Copy("/usr/bin/mono-sgen", launcher)
+        Dim start As New ProcessStartInfo(launcher, "AudioGenerator.exe") With {.WorkingDirectory = folder, .UseShellExecute = False}
+        If pathFirst IsNot Nothing Then start.EnvironmentVariables("PATH") = pathFirst & ":" & start.EnvironmentVariables("PATH")
+        Return Process.Start(start)
+    End Function
+
+    ''' <summary>
+    ''' The first X window whose title matches pattern, waiting 20 seconds at the most.
+    ''' </summary>
+    Function FindWindow(ByVal pattern As String) As String
+        For i As Integer = 1 To 40
+            Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name """ & pattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim found As String = search.StandardOutput.ReadLine()
+            search.WaitForExit()
+            If found <> "" Then Return found
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    Sub Xdotool(ByVal arguments As String)
+        Process.Start("xdotool", arguments).WaitForExit()
+    End Sub
+
+    ''' <summary>
     ''' The graph of the main window, as it is drawn now.
     ''' </summary>
     Function Graph(ByVal main As frmMain) As Bitmap
