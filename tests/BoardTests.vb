@@ -5,17 +5,10 @@ Imports System.Linq
 ''' </summary>
 <TestFixture>
 Public Class BoardTests
+    Inherits ProgramFixture
 
     Private Const WM_DEVICECHANGE As Integer = &H219
     Private Const DBT_DEVNODES_CHANGED As Integer = &H7
-
-    <SetUp> Public Sub SetUp()
-        ResetSettings()
-    End Sub
-
-    <TearDown> Public Sub TearDown()
-        CloseAll()
-    End Sub
 
     <Test> Public Sub ConnectFindsTheBoardAndGoesOnLine()
         Dim main As frmMain = StartMain()
@@ -46,11 +39,15 @@ Public Class BoardTests
         Next
         dataTable = table.Clone()
 
+        main.nudTableNr.Value = 3
         main.btnTxTable.PerformClick()
         Array.Clear(dataTable, 0, dataTable.Length)
         main.btnRxTable.PerformClick()
 
         Assert.AreEqual(table, dataTable.Take(ASSE_X + 1).ToArray())
+        main.nudTableNr.Value = 4
+        main.btnRxTable.PerformClick()
+        Assert.AreNotEqual(table, dataTable.Take(ASSE_X + 1).ToArray(), "table 4 is another table")
     End Sub
 
     <Test> Public Sub DisconnectResetsTheBoardAndGoesOffLine()
@@ -84,10 +81,7 @@ Public Class BoardTests
     End Sub
 
     <Test> Public Sub TestCmdShowsTheAnswerOfTheBoard()
-        reg.registryWrite("Main", "Debug", True)
-        reg.registryWrite("Main", "EnableDebugLog", True)
-        reg.registryWrite("Main", "DebugLogPath", IO.Path.GetTempPath())
-        StartMain()
+        StartDebug(IO.Path.GetTempPath())
 
         CType(Forms.frmLog.Controls("btnTestCmd"), Button).PerformClick()
         Dim test As frmTestCommand = Forms.frmTestCommand

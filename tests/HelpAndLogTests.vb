@@ -5,29 +5,18 @@ Imports System.Linq
 ''' </summary>
 <TestFixture>
 Public Class HelpAndLogTests
+    Inherits ProgramFixture
 
     Private logFolder As String
 
-    <SetUp> Public Sub SetUp()
-        ResetSettings()
+    <SetUp> Public Sub NewLogFolder()
         logFolder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString)
         IO.Directory.CreateDirectory(logFolder)
     End Sub
 
-    <TearDown> Public Sub TearDown()
-        CloseAll()
+    <TearDown> Public Sub RemoveLogFolder()
         IO.Directory.Delete(logFolder, True)
     End Sub
-
-    ''' <summary>
-    ''' Starts the program in debug mode, logging to logFolder.
-    ''' </summary>
-    Private Function StartDebug() As frmMain
-        reg.registryWrite("Main", "Debug", True)
-        reg.registryWrite("Main", "EnableDebugLog", True)
-        reg.registryWrite("Main", "DebugLogPath", logFolder)
-        Return StartMain()
-    End Function
 
     Private Function Lines() As List(Of String)
         Return Forms.frmLog.lbHex.Items.Cast(Of String).ToList()
@@ -84,7 +73,7 @@ Public Class HelpAndLogTests
     End Sub
 
     <Test> Public Sub DebugModeShowsTheLogWindowAndWritesTheLogFile()
-        Dim main As frmMain = StartDebug()
+        Dim main As frmMain = StartDebug(logFolder)
 
         Assert.IsTrue(Forms.frmLog.Visible)
         Assert.IsTrue(main.nudTableNr.Visible, "Table Nr shows in debug mode")
@@ -95,7 +84,7 @@ Public Class HelpAndLogTests
     End Sub
 
     <Test> Public Sub ALineIsCutToItsTimeAndKeepsItsTypeWhereTheColourIsRead()
-        StartDebug()
+        StartDebug(logFolder)
 
         Log.logMsg(MessageType.Warning, "a warning")
 
@@ -105,7 +94,7 @@ Public Class HelpAndLogTests
     End Sub
 
     <Test> Public Sub StopPausesTheLinesStartResumesThemClearEmptiesTheList()
-        StartDebug()
+        StartDebug(logFolder)
         Dim startStop As Button = Forms.frmLog.Controls("btnStartStop")
 
         startStop.PerformClick()
@@ -120,12 +109,12 @@ Public Class HelpAndLogTests
     End Sub
 
     <Test> Public Sub MsgAliveAndVerboseAreKeptAndVerboseNamesTheCommands()
-        StartDebug()
+        StartDebug(logFolder)
         Click(Forms.frmLog.chbMsgAlive)
         Click(Forms.frmLog.chbMsgVerbose)
         CloseAll()
 
-        Dim main As frmMain = StartDebug()
+        Dim main As frmMain = StartDebug(logFolder)
         Assert.IsTrue(Forms.frmLog.chbMsgAlive.Checked And flagAliveMsg)
         Assert.IsTrue(Forms.frmLog.chbMsgVerbose.Checked)
         main.btnRxTable.PerformClick()
@@ -135,7 +124,7 @@ Public Class HelpAndLogTests
     <TestCase(":95" & vbCr, "CON: SendCMD [CMD_TAKECONTROL][:95" & vbCr & "].")>
     <TestCase(":77" & vbCr, "CON: SendCMD [:77" & vbCr & "].")>
     Public Sub VerboseNamesAKnownCommandAndLeavesAnUnknownOne(ByVal command As String, ByVal expected As String)
-        StartDebug()
+        StartDebug(logFolder)
         Click(Forms.frmLog.chbMsgVerbose)
 
         Forms.frmConnectAudioGen.sendCMD(command)
@@ -144,7 +133,7 @@ Public Class HelpAndLogTests
     End Sub
 
     <Test> Public Sub ClosingTheLogWindowKeepsItsPosition()
-        StartDebug()
+        StartDebug(logFolder)
         Forms.frmLog.Location = New Point(70, 60)
 
         Forms.frmLog.Close()
@@ -152,7 +141,7 @@ Public Class HelpAndLogTests
         Log.logMsg(0, "after the window closed")
         CloseAll()
 
-        StartDebug()
+        StartDebug(logFolder)
         Assert.AreEqual(New Point(70, 60), Forms.frmLog.Location)
     End Sub
 

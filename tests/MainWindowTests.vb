@@ -2,14 +2,7 @@ Imports System.Linq
 
 <TestFixture>
 Public Class MainWindowTests
-
-    <SetUp> Public Sub SetUp()
-        ResetSettings()
-    End Sub
-
-    <TearDown> Public Sub TearDown()
-        CloseAll()
-    End Sub
+    Inherits ProgramFixture
 
     <Test> Public Sub StartConnectsThenShowsTheMainWindowWhereItWas()
         reg.registryWrite("Status", "MainPosX", 40)

@@ -35,6 +35,16 @@ Module Program
     End Function
 
     ''' <summary>
+    ''' Starts the program in debug mode with its log window, logging to logFolder.
+    ''' </summary>
+    Function StartDebug(ByVal logFolder As String) As frmMain
+        reg.registryWrite("Main", "Debug", True)
+        reg.registryWrite("Main", "EnableDebugLog", True)
+        reg.registryWrite("Main", "DebugLogPath", logFolder)
+        Return StartMain()
+    End Function
+
+    ''' <summary>
     ''' Disposes every form of the program, so that the next test starts it anew.
     ''' </summary>
     Sub CloseAll()
@@ -162,3 +172,18 @@ Module Program
     End Function
 
 End Module
+
+''' <summary>
+''' Each test starts from new settings and leaves no form of the program behind.
+''' </summary>
+Public MustInherit Class ProgramFixture
+
+    <SetUp> Public Sub NewSettings()
+        ResetSettings()
+    End Sub
+
+    <TearDown> Public Sub CloseProgram()
+        CloseAll()
+    End Sub
+
+End Class
