@@ -294,6 +294,8 @@ Public Class frmMain
             MessageBox.Show(e.Message, "Import file", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
+        PanelData1.Refresh()
+
     End Sub
 
     Private Sub exportTable()

@@ -148,7 +148,9 @@ Public Class MainWindowTests
         Next
         Dim picture As Bitmap = Graph(main)
         Dim stepX As Single = picture.Width / ASSE_X, stepY As Single = picture.Height / ASSE_Y
-        Assert.AreEqual(Color.Yellow.ToArgb, picture.GetPixel(CInt(200.5 * stepX), CInt((ASSE_Y - 100) * stepY)).ToArgb, "the graph shows it")
+        For Each column As Integer In {20, 200, 250}
+            Assert.AreEqual(Color.Yellow.ToArgb, picture.GetPixel(CInt((column + 0.5) * stepX), CInt((ASSE_Y - column \ 2) * stepY)).ToArgb, "the graph shows column " & column)
+        Next
     End Sub
 
     <Test> Public Sub ImportOfAShortFileSaysSoAndKeepsTheRowsRead()

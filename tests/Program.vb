@@ -162,12 +162,13 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' The graph of the main window, as it is drawn now.
+    ''' The graph of the main window, as the screen shows it now.
     ''' </summary>
     Function Graph(ByVal main As frmMain) As Bitmap
         Dim screen As Control = main.PanelData1.Controls("ScaleScreen1")
         Dim picture As New Bitmap(screen.Width, screen.Height)
-        screen.DrawToBitmap(picture, New Rectangle(0, 0, screen.Width, screen.Height))
+        Application.DoEvents()
+        Graphics.FromImage(picture).CopyFromScreen(screen.PointToScreen(Point.Empty), Point.Empty, screen.Size)
         Return picture
     End Function
 
