@@ -137,8 +137,7 @@ Module WaveForm
     ''' <summary>
     ''' The sample is 128 + amplitude/2 * sin + offset, so amplitude is peak to peak. For example,
     ''' amplitude 100 and offset 0 give 178 at the crest and 78 at the trough. A sample outside
-    ''' 0..255 throws on the Byte store, and the Catch returns the table as filled so far, with
-    ''' later entries left at 0.
+    ''' 0..255 is clipped to 0 or 255.
     ''' </summary>
     Private Function waveSine(ByVal nrPeriodi As Int16, ByVal amplitude As Int16, ByVal offset As Integer) As Array
         Dim dataTable(CommonFunctions.ASSE_X) As Byte
@@ -148,7 +147,7 @@ Module WaveForm
                 ' The phase advances 2*PI*nrPeriodi over the 256 samples, so the table holds
                 ' nrPeriodi full cycles.
                 buff = Math.Sin((i * 2 * Math.PI) / (ASSE_X + 1) * nrPeriodi)
-                dataTable(i) = CInt(128 - amplitude / 2 + (buff + 1) * amplitude / 2 + offset)
+                dataTable(i) = Math.Min(Math.Max(CInt(128 - amplitude / 2 + (buff + 1) * amplitude / 2 + offset), 0), ASSE_Y)
             Next
         Catch ex As Exception
         End Try
@@ -243,9 +242,8 @@ Module WaveForm
             Try
                 For counter = 1 To step_ + incr
                     ' For example, with nrPeriodi 3, amplitude 63 and offset 0, the period is 85
-                    ' and counter 1 gives Int(65.5) = 65. A Byte overflow abandons the rest of
-                    ' that period, and the next period writes from the same point.
-                    dataTable(point) = Int(Sawtooth(counter, 0, 127, CommonFunctions.ASSE_X / nrPeriodi, amplitude) + offset)
+                    ' and counter 1 gives Int(65.5) = 65. A sample outside 0..255 is clipped.
+                    dataTable(point) = Math.Min(Math.Max(Int(Sawtooth(counter, 0, 127, CommonFunctions.ASSE_X / nrPeriodi, amplitude) + offset), 0), ASSE_Y)
                     point += 1
                 Next
             Catch ex As Exception
@@ -292,7 +290,7 @@ Module WaveForm
             End If
             Try
                 For counter = 1 To step_ + incr
-                    dataTable(point) = Int(Triangle(counter, 0, 127, CommonFunctions.ASSE_X / nrPeriodi, amplitude) + offset)
+                    dataTable(point) = Math.Min(Math.Max(Int(Triangle(counter, 0, 127, CommonFunctions.ASSE_X / nrPeriodi, amplitude) + offset), 0), ASSE_Y)
                     point += 1
                 Next
             Catch ex As Exception

@@ -25,6 +25,9 @@ Public Class MainWindowTests
     <TestCase(3, 3, 63, 0, New Integer() {0, 65}, TestName:="Sawtooth")>
     <TestCase(4, 1, 63, 20, New Integer() {0, 190, 50, 190, 51, 64, 255, 64}, TestName:="Pulse")>
     <TestCase(5, 1, 63, 0, New Integer() {0, 189, 127, 64}, TestName:="Triangle")>
+    <TestCase(0, 1, 256, 0, New Integer() {64, 255, 128, 128}, TestName:="Sin(x) clipped at the top")>
+    <TestCase(3, 1, 100, 50, New Integer() {228, 255, 255, 77}, TestName:="Sawtooth clipped at the top")>
+    <TestCase(5, 1, 100, 50, New Integer() {0, 255, 127, 77}, TestName:="Triangle clipped at the top")>
     Public Sub GenerateFillsTheTableWithTheShape(ByVal shape As Integer, ByVal periods As Integer, ByVal parameter1 As Integer, ByVal parameter2 As Integer, ByVal samples() As Integer)
         Dim main As frmMain = StartMain()
 
