@@ -118,7 +118,7 @@ Public Class frmConnectAudioGen
         For Each Handler As [Delegate] In [event].GetInvocationList()
 
             Dim syncer As ComponentModel.ISynchronizeInvoke = _
-                CType(Handler.Target, ComponentModel.ISynchronizeInvoke)
+                TryCast(Handler.Target, ComponentModel.ISynchronizeInvoke)
 
             If syncer IsNot Nothing AndAlso syncer.InvokeRequired Then
                 syncer.BeginInvoke(Handler, data)
@@ -184,7 +184,7 @@ Public Class frmConnectAudioGen
     End Function
 
     Public Function sendBuffer(ByVal cmd As String, ByVal buffer() As Byte) As Boolean
-        comm.SendOutputReports(buffer)
+        sendBuffer = comm.SendOutputReports(buffer)
     End Function
 
     Public Function sendAndReceiveBuffer(ByVal msg As String, ByVal bytesNr As Integer) As Array

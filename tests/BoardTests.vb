@@ -52,10 +52,13 @@ Public Class BoardTests
 
     <Test> Public Sub DisconnectResetsTheBoardAndGoesOffLine()
         Dim main As frmMain = StartMain()
+        Dim lost As String = Nothing
+        AddHandler Forms.frmConnectAudioGen.connectionLost, Sub(sender, status) lost = status
 
         main.btnDisconnect.PerformClick()
 
         Assert.IsTrue(WaitFor(Function() main.tssOnLine.Text = "Off Line"))
+        Assert.IsTrue(WaitFor(Function() lost IsNot Nothing), "a handler of a class that is no control")
         Assert.AreEqual(0, Forms.frmConnectAudioGen.status)
         Assert.IsFalse(main.btnTxTable.Enabled Or main.btnRxTable.Enabled Or main.btnDisconnect.Enabled)
     End Sub
