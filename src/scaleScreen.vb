@@ -250,13 +250,14 @@ Public Class scaleScreen
 
         ' A new bitmap on every paint keeps m_BufferBitmap holding only the grid, never the curve.
         Dim cacheBM As Bitmap
-        cacheBM = New Bitmap(Me.Size.Width, Me.Size.Height, Me.CreateGraphics())
+        cacheBM = New Bitmap(Me.Size.Width, Me.Size.Height, gr)
 
         If flagScale Then
             m_BufferGraphics = Graphics.FromImage(cacheBM)
             m_BufferGraphics.Clear(gridType(gridKey).backColor)
             drawScale(m_BufferGraphics)
             m_BufferGraphics.DrawImage(cacheBM, 0, 0)
+            If m_BufferBitmap IsNot Nothing Then m_BufferBitmap.Dispose()
             m_BufferBitmap = cacheBM
         Else
             m_BufferGraphics = Graphics.FromImage(cacheBM)
@@ -275,6 +276,7 @@ Public Class scaleScreen
             flagScale = False
             DrawForm(gr)
         Else
+            cacheBM.Dispose()
         End If
     End Sub
 
@@ -369,16 +371,17 @@ Public Class scaleScreen
             myCurvePosition.X = myMousePosition.X
             Try
                 ' If reading dataTable fails, the marker and labels are skipped for this paint.
-                myCurvePosition.Y = ((ASSE_Y - dataTable(myMousePosition.X / stepX)) * stepY)
+                myCurvePosition.Y = ((ASSE_Y - dataTable(Int(myMousePosition.X / stepX))) * stepY)
             Catch ex As Exception
+                ff.Dispose() : penMark.Dispose() : penMouse.Dispose()
                 Exit Sub
             End Try
             gMG.DrawLine(penMark, myCurvePosition.X, 0, myCurvePosition.X, Me.Height)
             gMG.DrawLine(penMark, 0, myCurvePosition.Y, Me.Width, myCurvePosition.Y)
-            sf = (myCurvePosition.X / stepX) : sfX = sf.ToString
+            sf = Int(myCurvePosition.X / stepX) : sfX = sf.ToString
             myY = Me.adjustCursorPosX(myCurvePosition.X, gMG, ff, sfX)
             gMG.DrawString(sfX, ff, Brushes.Orange, myY, Me.Height - 15)
-            mys = dataTable(myMousePosition.X / stepX).ToString
+            mys = dataTable(Int(myMousePosition.X / stepX)).ToString
             ' The value label sits above the line, or below it when within 15 px of the top so it
             ' is not cut off.
             If myCurvePosition.Y > 15 Then
@@ -387,6 +390,7 @@ Public Class scaleScreen
                 gMG.DrawString(mys, ff, Brushes.Orange, 0, myCurvePosition.Y)
             End If
         End If
+        ff.Dispose() : penMark.Dispose() : penMouse.Dispose()
 
     End Sub
 
