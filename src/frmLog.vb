@@ -66,7 +66,7 @@ Public Class frmLog
             msgSt += " x64"
         Else
             If IntPtr.Size = 4 Then
-                msgSt += "x32"
+                msgSt += " x32"
             End If
         End If
         ' Log a banner
@@ -104,6 +104,7 @@ Public Class frmLog
         ' normal position stays stored.
         saveLog()
         Log.logTitle("Log window closed")
+        RemoveHandler Log.logMsgEvt, AddressOf displayMsg
     End Sub
 
     Private Sub displayMsg(ByVal msg As String, ByVal messageType As Integer)
@@ -278,6 +279,7 @@ Public Class frmLog
             End If
         End If
         e.Graphics.DrawString(s, newFont, newBrush, e.Bounds.X, e.Bounds.Y)
+        newFont.Dispose()
 
     End Sub
 
