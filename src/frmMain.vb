@@ -74,11 +74,12 @@ Public Class frmMain
         LocX = reg.registryRead("Status", "MainPosX", 0)
         LocY = reg.registryRead("Status", "MainPosY", 0)
 
-        RecSize.Width = reg.registryRead("Status", "MainWidth", 500)
-        RecSize.Height = reg.registryRead("Status", "MainHeight", 200)
+        RecSize.Width = reg.registryRead("Status", "MainWidth", Me.Size.Width)
+        RecSize.Height = reg.registryRead("Status", "MainHeight", Me.Size.Height)
 
         'set form position and dimension
         Me.Location = New Point(LocX, LocY)
+        Me.Size = RecSize
         RecSize.Height = 512
         RecSize.Width = 512
         PanelData1.Location = New Point(0, 0)
@@ -479,6 +480,7 @@ Public Class frmMain
                     ' Let the base form process the message.
                     MyBase.WndProc(m)
                 Catch ex As Exception
+                    Throw
                 End Try
         End Select
 
