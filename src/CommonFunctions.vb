@@ -121,9 +121,10 @@ Module CommonFunctions
         Dim retVal As Int32
         Dim Sep As String
         Dim holder As String = New String("a"c, 10)
-        ' GetLocaleInfo returns 0 on failure, which gives an empty string.
+        ' The count GetLocaleInfo returns includes the terminating null, which is left out. It
+        ' returns 0 on failure, which gives an empty string.
         retVal = GetLocaleInfo(LOCALE_USER_DEFAULT, LOCALE_STHOUSAND, holder, 10)
-        Sep = Left(holder, retVal)
+        Sep = Left(holder, Math.Max(retVal - 1, 0))
 
         ThousandSeparator = Sep
     End Function
@@ -254,9 +255,9 @@ Module CommonFunctions
 
     Declare Sub Sleep Lib "kernel32" (ByVal dwMiliseconds As Integer)
 
-    Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef X As Decimal) As Boolean
+    Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef X As Long) As Boolean
 
-    Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef X As Decimal) As Boolean
+    Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef X As Long) As Boolean
 
     Public Const HH_DISPLAY_TOPIC As Integer = &H0
     Public Const HH_DISPLAY_TOC As Integer = &H1
