@@ -190,8 +190,8 @@ Module WaveForm
                 full_Tmp = Math.Round((Math.Cos(20 * buff) * Math.Sin(buff)) * ampiezza + stop_, 0)
                 If full_Tmp < 0 Then
                     dataTable(arrayIndex) = 0
-                ElseIf full_Tmp > 255 Then
-                    dataTable(arrayIndex) = 255
+                ElseIf full_Tmp > ASSE_Y Then
+                    dataTable(arrayIndex) = ASSE_Y
                 Else
                     dataTable(arrayIndex) = Math.Round(full_Tmp)
                 End If

@@ -32,7 +32,7 @@ Public Class frmConnectAudioGen
         Else
             If testFwVersion() = True Then
                 lblMessage.Text = "Audio Generator found."
-                sendAck(":95" & vbCr)
+                sendAck(CMD_TAKECONTROL)
                 tmrVisible.Enabled = True
             Else
                 lblMessage.Text = "Audio Generator firmware is incompatible."
@@ -57,15 +57,15 @@ Public Class frmConnectAudioGen
             If comm.FindTheHid() = True Then
 
                 logMsg(0, "CON: read ID msg on port [HID].")
-                tmp = sendAndReceive(":99" & vbCr)
+                tmp = sendAndReceive(CMD_ID)
 
                 ' An empty reply (timeout) never matches, so it counts as not found.
-                If InStr(tmp, "teltatix AudioGen  ", CompareMethod.Text) > 0 Then
+                If InStr(tmp, STR_ID, CompareMethod.Text) > 0 Then
 
                     ' Mid is 1-based: characters 19 to 23 of the reply become the firmware
                     ' version, and characters 8 to 17 are logged as the board name.
                     versionFW = Mid(tmp, 19, 5)
-                    descrFW = "teltatix AudioGenerator"
+                    descrFW = DESC_ID
                     logMsg(0, "CON: board [" & Mid(tmp, 8, 10) & _
                               "] [" & versionFW & "] FOUND on port [HID].")
                     myStatus = 2
@@ -135,7 +135,7 @@ Public Class frmConnectAudioGen
         logMsg(2, "CON: SendACK [" & msg & "].")
         ' Up to three send/read attempts. Only the exact reply ":ACK " with its trailing space
         ' counts.
-        For i As Integer = 1 To 3
+        For i As Integer = 1 To RETRY_MAX
             If comm.SendOutputReports(strToByteArray(msg)) = True Then
 
                 txtMsg = bufferToMsg(comm.ReadInputReports(False))
@@ -165,7 +165,7 @@ Public Class frmConnectAudioGen
         Dim txtMsg As String = ""
 
         logMsg(2, "CON: Send&Receive [" & msg & "].")
-        For i As Integer = 1 To 3
+        For i As Integer = 1 To RETRY_MAX
             comm.SendOutputReports(strToByteArray(msg))
             txtMsg = bufferToMsg(comm.ReadInputReports(False))
 

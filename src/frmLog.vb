@@ -85,7 +85,7 @@ Public Class frmLog
                   DetectFramework.WindowsPath & "].")
         Log.logMsg(0, "LOG: .Net Framework [" & _
                 DetectFramework.FrameworkVersion & "].")
-        Log.logMsg(0, "LOG: S/W [" & S & "] vers. [01.00].")
+        Log.logMsg(0, "LOG: S/W [" & S & "] vers. [" & CURRENT_SW & "].")
         Log.logMsg(0, "LOG: Logging alive messages [" & _
                     CommonFunctions.flagAliveMsg.ToString() & "].")
         Log.logMsg(0, "LOG: Logging verbose messages [" & _

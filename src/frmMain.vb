@@ -47,7 +47,7 @@ Public Class frmMain
         Dim RecSize As Drawing.Size
 
         ' registry path parameter key
-        reg.registryKeyValue = "Software\BrareVik\AudioGen\"
+        reg.registryKeyValue = REGISTRY_KEY
 
         '******************** CHK ALREADY RUNNING ********************
 
@@ -60,7 +60,7 @@ Public Class frmMain
         updateRegistry()
 
         '******************** FILENAME DEBUG LOG *******************
-        debugLogFileName = reg.registryRead("Main", "DebugLogPath", getdataDir) + "\" + "AudioGenDebug" + ".log"
+        debugLogFileName = reg.registryRead("Main", "DebugLogPath", getdataDir) + "\" + DEBUG_LOG_FILENAME
 
         '******************** DEBUG LOG FILE *******************
         'if debug flag is on and enable debug log = true then open the log form
@@ -247,7 +247,7 @@ Public Class frmMain
         With OpenFileDialog1
             .DefaultExt = "csv"
             .InitialDirectory = getdataDir()
-            .FileName = "WaveTable.csv"
+            .FileName = FILENAME_EXPORT
             .Filter = "Csv files (*.csv)|*.csv|All files (*.*)|*.*"
             .FilterIndex = 1
             .CheckFileExists = True
@@ -277,7 +277,7 @@ Public Class frmMain
 
             ' get first line with delta and digits config
             string2 = aLines(0)
-            recFields = string2.Split(";")
+            recFields = string2.Split(SEPARATOR)
 
             ' load wave file into data table
             For i = 0 To ASSE_X
@@ -285,7 +285,7 @@ Public Class frmMain
                 ' 2 lines. A shorter file raises an index error, which the catch below reports,
                 ' and the rows already read stay in dataTable.
                 string2 = aLines(i + 1)
-                recFields = string2.Split(";")
+                recFields = string2.Split(SEPARATOR)
                 ' Only the value column is used. Rows are placed by their order in the file, not
                 ' by their step number.
                 dataTable(i) = recFields(1)
@@ -308,7 +308,7 @@ Public Class frmMain
         With SaveFileDialog1
             .DefaultExt = "csv"
             .InitialDirectory = getdataDir()
-            .FileName = "WaveTable.csv"
+            .FileName = FILENAME_EXPORT
             .Filter = "Csv files (*.csv)|*.csv|All files (*.*)|*.*"
             .FilterIndex = 1
             .OverwritePrompt = True
@@ -337,7 +337,7 @@ Public Class frmMain
                 For i = 0 To ASSE_X
                     ' The same layout importTable reads: header, then "step;value" with CRLF. For
                     ' example, step 5 with value 128 gives "5;128".
-                    wrFile.Write(i.ToString & ";" & dataTable(i).ToString & vbCrLf)
+                    wrFile.Write(i.ToString & SEPARATOR & dataTable(i).ToString & vbCrLf)
 
                 Next
 
@@ -531,7 +531,7 @@ Public Class frmMain
 
         ' The command is ":10", the table number and CR. With table 3 this is ":103" + CR. Four
         ' packets must then be read in this order.
-        frmConnectAudioGen.sendCMD(":10" & nudTableNr.Value.ToString & vbCr)
+        frmConnectAudioGen.sendCMD(CMD_ReadTable & nudTableNr.Value.ToString & vbCr)
 
         tmppacket = frmConnectAudioGen.receiveBuffer(64)
         Array.Copy(tmppacket, 0, RxTable, 0, 64)
@@ -562,7 +562,7 @@ Public Class frmMain
 
         ' The command is ":20", the table number and CR. It must go before the four "S" packets,
         ' which are sent in table order.
-        frmConnectAudioGen.sendCMD(":20" & nudTableNr.Value.ToString & vbCr)
+        frmConnectAudioGen.sendCMD(CMD_SendTable & nudTableNr.Value.ToString & vbCr)
 
         Array.Copy(TxTable, 0, tmppacket, 0, 64)
         frmConnectAudioGen.sendBuffer("S", tmppacket)
@@ -582,7 +582,7 @@ Public Class frmMain
         If Not (frmConnectAudioGen.status = 2) Then
             Exit Sub
         End If
-        frmConnectAudioGen.sendCMD(":*" & vbCr)
+        frmConnectAudioGen.sendCMD(CMD_RESETPIC)
     End Sub
 
     Private Sub cbGrid_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbGrid.CheckStateChanged
@@ -638,7 +638,7 @@ Public Class frmMain
             Exit Sub
         End If
         ' Only the ":*" command is sent. No local status or LED is changed here.
-        frmConnectAudioGen.sendCMD(":*" & vbCr)
+        frmConnectAudioGen.sendCMD(CMD_RESETPIC)
     End Sub
 
 End Class
