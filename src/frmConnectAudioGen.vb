@@ -26,7 +26,7 @@ Public Class frmConnectAudioGen
 
         If testHid() = False Then
             lblMessage.Text = "Audio Generator not found."
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Thread.Sleep(1000)
             Me.DialogResult = DialogResult.Cancel
         Else
@@ -40,7 +40,7 @@ Public Class frmConnectAudioGen
             End If
             ' Set for any recognised board, even when the firmware is rejected, so the retry loop
             ' stops either way.
-            myStatus = 2
+            myStatus = onLineStatus.onLine
         End If
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -50,7 +50,7 @@ Public Class frmConnectAudioGen
     Private Function testHid() As Boolean
 
         Dim tmp As String
-        myStatus = 1
+        myStatus = onLineStatus.inProgress
 
         Try
 
@@ -68,11 +68,11 @@ Public Class frmConnectAudioGen
                     descrFW = DESC_ID
                     logMsg(0, "CON: board [" & Mid(tmp, 8, 10) & _
                               "] [" & versionFW & "] FOUND on port [HID].")
-                    myStatus = 2
+                    myStatus = onLineStatus.onLine
                     testHid = True
                 Else
                     logMsg(3, "CON: board not recognized, got [" & tmp & "].")
-                    myStatus = 0
+                    myStatus = onLineStatus.offLine
                     testHid = False
 
                 End If
@@ -81,16 +81,16 @@ Public Class frmConnectAudioGen
 
                 logMsg(0, "CON: *** NO board FOUND ***.")
                 descrFW = ""
-                myStatus = 0
+                myStatus = onLineStatus.offLine
                 testHid = False
 
             End If
 
         Catch excp As System.Exception
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             logMsg(0, "CON: testHid exception [" & excp.Message & "].")
             descrFW = ""
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             testHid = False
         End Try
 
@@ -101,7 +101,7 @@ Public Class frmConnectAudioGen
 
     Private Sub myThreadConnectionLost(ByVal sender As Object, ByVal status As String)
         ' Status is cleared before handlers run, so any handler reading status sees 0.
-        myStatus = 0
+        myStatus = onLineStatus.offLine
         Raise(connectionLostEvent, New Object() {sender, status})
     End Sub
     ''' <summary>
@@ -270,7 +270,7 @@ Public Class frmConnectAudioGen
             ProgressBar1.PerformStep()
             Me.Refresh()
             tryToConnect()
-            If myStatus = 2 Then Exit For
+            If myStatus = onLineStatus.onLine Then Exit For
             ' Exit is clickable only between attempts. DoEvents lets that click be handled while
             ' the loop runs.
             btnExit.Enabled = True

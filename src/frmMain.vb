@@ -102,12 +102,12 @@ Public Class frmMain
         ' Start identification of the HID Device
         frmConnectAudioGen.ShowDialog()
         ' Status 2 is the only value treated as connected. Everything else shows off line.
-        If frmConnectAudioGen.status = 2 Then
-            setOnLineLed(2)
+        If frmConnectAudioGen.status = onLineStatus.onLine Then
+            setOnLineLed(onLineStatus.onLine)
             frmConnectAudioGen.startContinuosRxData()
             logMsg(0, "AudioGen: unit CONNECTED.")
         Else
-            setOnLineLed(0)
+            setOnLineLed(onLineStatus.offLine)
             logMsg(3, "AudioGen: unit NOT CONNECTED.")
         End If
 
@@ -125,7 +125,7 @@ Public Class frmMain
         descrFW = ""
 
         'set off line led
-        setOnLineLed(0)
+        setOnLineLed(onLineStatus.offLine)
         logMsg(3, "AudioGen: unit NOT CONNECTED.")
 
     End Sub
@@ -138,37 +138,37 @@ Public Class frmMain
         Dim ledImage As System.Drawing.Bitmap = Nothing
 
         Select Case status
-            Case 0
+            Case onLineStatus.offLine
                 Me.btnDisconnect.Enabled = False
                 Me.btnRxTable.Enabled = False
                 Me.btnTxTable.Enabled = False
                 Me.tssOnLine.Text = "Off Line"
                 ledImage = My.Resources.red_off
-            Case 1
+            Case onLineStatus.inProgress
                 Me.btnDisconnect.Enabled = False
                 Me.btnRxTable.Enabled = False
                 Me.btnTxTable.Enabled = False
                 Me.tssOnLine.Text = "Connecting"
                 ledImage = My.Resources.red_on
-            Case 2
+            Case onLineStatus.onLine
                 Me.btnDisconnect.Enabled = True
                 Me.btnRxTable.Enabled = True
                 Me.btnTxTable.Enabled = True
                 Me.tssOnLine.Text = "On Line"
                 ledImage = My.Resources.green_blink
-            Case 3
+            Case onLineStatus.onLineLogging
                 Me.btnDisconnect.Enabled = True
                 Me.btnRxTable.Enabled = True
                 Me.btnTxTable.Enabled = True
                 Me.tssOnLine.Text = "Collecting Data"
                 ledImage = My.Resources.yellow_blink
-            Case 4
+            Case onLineStatus.onHold
                 Me.btnDisconnect.Enabled = False
                 Me.btnRxTable.Enabled = False
                 Me.btnTxTable.Enabled = False
                 Me.tssOnLine.Text = "On Hold"
                 ledImage = My.Resources.red_on
-            Case 5
+            Case onLineStatus.wait
                 Me.btnDisconnect.Enabled = False
                 Me.btnRxTable.Enabled = False
                 Me.btnTxTable.Enabled = False
@@ -433,7 +433,7 @@ Public Class frmMain
 
                     ' &H7 is DBT_DEVNODES_CHANGED. A reconnect is tried only while the unit is not
                     ' on line (status 2).
-                    If m.WParam.ToInt32 = &H7 And Not (frmConnectAudioGen.status = 2) Then
+                    If m.WParam.ToInt32 = &H7 And Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
 
                         'The device configuration of the system has changed.
                         logMsg(0, "MAIN: AudioGen unit board searching...")
@@ -441,13 +441,13 @@ Public Class frmMain
                         ' start auto connection sub
                         frmConnectAudioGen.tryToConnect()
 
-                        If frmConnectAudioGen.status = 2 Then
-                            setOnLineLed(2)
+                        If frmConnectAudioGen.status = onLineStatus.onLine Then
+                            setOnLineLed(onLineStatus.onLine)
                             frmConnectAudioGen.startContinuosRxData()
                             logMsg(0, "MAIN: AudioGen unit CONNECTED.")
                             logTitle("Start Connection executed")
                         Else
-                            setOnLineLed(0)
+                            setOnLineLed(onLineStatus.offLine)
                             logMsg(4, "MAIN: AudioGen unit Connection failed")
                         End If
 
@@ -462,8 +462,8 @@ Public Class frmMain
                     Else
 
                         ' disconnected
-                        frmConnectAudioGen.status = 0
-                        setOnLineLed(0)
+                        frmConnectAudioGen.status = onLineStatus.offLine
+                        setOnLineLed(onLineStatus.offLine)
                         logMsg(0, "MAIN: AudioGen unit OFF LINE.")
 
                     End If
@@ -525,7 +525,7 @@ Public Class frmMain
 
         ' The buttons are enabled only in states 2 and 3, but the status can change after that.
         ' This check sends nothing unless the status is exactly 2.
-        If Not (frmConnectAudioGen.status = 2) Then
+        If Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
             Exit Sub
         End If
 
@@ -554,7 +554,7 @@ Public Class frmMain
         ' 64 elements, one full packet. Each Array.Copy below overwrites all of it.
         Dim tmppacket(63) As Byte
 
-        If Not (frmConnectAudioGen.status = 2) Then
+        If Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
             Exit Sub
         End If
 
@@ -579,7 +579,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If Not (frmConnectAudioGen.status = 2) Then
+        If Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
             Exit Sub
         End If
         frmConnectAudioGen.sendCMD(CMD_RESETPIC)
@@ -634,7 +634,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnDisconnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDisconnect.Click
-        If Not (frmConnectAudioGen.status = 2) Then
+        If Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
             Exit Sub
         End If
         ' Only the ":*" command is sent. No local status or LED is changed here.

@@ -5,7 +5,7 @@
 Public Class frmTestCommand
 
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
-        If Not (frmConnectAudioGen.status = 2) Then
+        If Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
             Exit Sub
         End If
         txtAnswer.Text = frmConnectAudioGen.sendAndReceive(txtCommand.Text & vbCr)
