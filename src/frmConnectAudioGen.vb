@@ -15,7 +15,7 @@ Public Class frmConnectAudioGen
         Me.Icon = My.Resources.serialPort
         lblAuthor.Text = "teltatix AudioGen   v01.00"
         ProgressBar1.Visible = False
-        logMsg(0, "CON: loading drive: [HID].")
+        logMsg(MessageType.Info, "CON: loading drive: [HID].")
         comm = New SerialHID
         AddHandler comm.ThreadConnectionLost, AddressOf myThreadConnectionLost
         tmrConnect.Enabled = True
@@ -56,7 +56,7 @@ Public Class frmConnectAudioGen
 
             If comm.FindTheHid() = True Then
 
-                logMsg(0, "CON: read ID msg on port [HID].")
+                logMsg(MessageType.Info, "CON: read ID msg on port [HID].")
                 tmp = sendAndReceive(CMD_ID)
 
                 ' An empty reply (timeout) never matches, so it counts as not found.
@@ -66,12 +66,12 @@ Public Class frmConnectAudioGen
                     ' version, and characters 8 to 17 are logged as the board name.
                     versionFW = Mid(tmp, 19, 5)
                     descrFW = DESC_ID
-                    logMsg(0, "CON: board [" & Mid(tmp, 8, 10) & _
+                    logMsg(MessageType.Info, "CON: board [" & Mid(tmp, 8, 10) & _
                               "] [" & versionFW & "] FOUND on port [HID].")
                     myStatus = onLineStatus.onLine
                     testHid = True
                 Else
-                    logMsg(3, "CON: board not recognized, got [" & tmp & "].")
+                    logMsg(MessageType.Warning, "CON: board not recognized, got [" & tmp & "].")
                     myStatus = onLineStatus.offLine
                     testHid = False
 
@@ -79,7 +79,7 @@ Public Class frmConnectAudioGen
 
             Else
 
-                logMsg(0, "CON: *** NO board FOUND ***.")
+                logMsg(MessageType.Info, "CON: *** NO board FOUND ***.")
                 descrFW = ""
                 myStatus = onLineStatus.offLine
                 testHid = False
@@ -88,7 +88,7 @@ Public Class frmConnectAudioGen
 
         Catch excp As System.Exception
             myStatus = onLineStatus.offLine
-            logMsg(0, "CON: testHid exception [" & excp.Message & "].")
+            logMsg(MessageType.Info, "CON: testHid exception [" & excp.Message & "].")
             descrFW = ""
             myStatus = onLineStatus.offLine
             testHid = False
@@ -132,7 +132,7 @@ Public Class frmConnectAudioGen
 
         Dim txtMsg As String = ""
 
-        logMsg(2, "CON: SendACK [" & msg & "].")
+        logMsg(MessageType.Sent, "CON: SendACK [" & msg & "].")
         ' Up to three send/read attempts. Only the exact reply ":ACK " with its trailing space
         ' counts.
         For i As Integer = 1 To RETRY_MAX
@@ -140,22 +140,22 @@ Public Class frmConnectAudioGen
 
                 txtMsg = bufferToMsg(comm.ReadInputReports(False))
                 If txtMsg = ":ACK " Then
-                    logMsg(1, "CON: SendACK received [" & txtMsg & "].")
+                    logMsg(MessageType.Received, "CON: SendACK received [" & txtMsg & "].")
                     sendAck = True
                     Exit Function
                 End If
             End If
-            logMsg(3, "CON: SendACK retry [" & i.ToString & "].")
+            logMsg(MessageType.Warning, "CON: SendACK retry [" & i.ToString & "].")
         Next
 
-        logMsg(3, "CON: SendACK missed ACK.")
+        logMsg(MessageType.Warning, "CON: SendACK missed ACK.")
         sendAck = False
 
     End Function
 
     Public Function sendCMD(ByVal msg As String) As Boolean
 
-        logMsg(2, "CON: SendCMD [" & msg & "].")
+        logMsg(MessageType.Sent, "CON: SendCMD [" & msg & "].")
         sendCMD = comm.SendOutputReports(strToByteArray(msg))
 
     End Function
@@ -164,7 +164,7 @@ Public Class frmConnectAudioGen
 
         Dim txtMsg As String = ""
 
-        logMsg(2, "CON: Send&Receive [" & msg & "].")
+        logMsg(MessageType.Sent, "CON: Send&Receive [" & msg & "].")
         For i As Integer = 1 To RETRY_MAX
             comm.SendOutputReports(strToByteArray(msg))
             txtMsg = bufferToMsg(comm.ReadInputReports(False))
@@ -172,13 +172,13 @@ Public Class frmConnectAudioGen
             ' Any non-empty reply is accepted. After three empty reads the caller gets "" and must
             ' treat it as a timeout.
             If txtMsg <> "" Then
-                logMsg(1, "CON: Send&Receive received [" & txtMsg & "].")
+                logMsg(MessageType.Received, "CON: Send&Receive received [" & txtMsg & "].")
                 Return txtMsg
             End If
-            logMsg(3, "CON: Send&Receive retry [" & i.ToString & "].")
+            logMsg(MessageType.Warning, "CON: Send&Receive retry [" & i.ToString & "].")
         Next
 
-        logMsg(1, "CON: [HID] Send&Receive timeout, no msg received.")
+        logMsg(MessageType.Received, "CON: [HID] Send&Receive timeout, no msg received.")
         Return ""
 
     End Function
@@ -193,7 +193,7 @@ Public Class frmConnectAudioGen
         ' skipped. Array.Copy throws if bytesNr exceeds the report length minus one.
         Dim tmp(bytesNr) As Byte
 
-        logMsg(2, "CON: Send&ReceiveBuffer [" & msg & "].")
+        logMsg(MessageType.Sent, "CON: Send&ReceiveBuffer [" & msg & "].")
         comm.SendOutputReports(strToByteArray(msg))
         tmpBuff = comm.ReadInputReports(False)
         Array.Copy(tmpBuff, 1, tmp, 0, bytesNr)
@@ -204,7 +204,7 @@ Public Class frmConnectAudioGen
         Dim tmpBuff(65) As Byte
         Dim tmp(bytesNr) As Byte
 
-        logMsg(2, "CON: ReceiveBuffer.")
+        logMsg(MessageType.Sent, "CON: ReceiveBuffer.")
         tmpBuff = comm.ReadInputReports(False)
         Array.Copy(tmpBuff, 1, tmp, 0, bytesNr)
         Return tmp
@@ -215,20 +215,20 @@ Public Class frmConnectAudioGen
         Dim txtMsg As String = ""
 
         txtMsg = bufferToMsg(comm.ReadInputReports(False))
-        logMsg(1, "CON: Receive [" & txtMsg & "].")
+        logMsg(MessageType.Received, "CON: Receive [" & txtMsg & "].")
         Return txtMsg
     End Function
 
     Public Sub startContinuosRxData()
-        logMsg(1, "CON: start RX events.")
+        logMsg(MessageType.Received, "CON: start RX events.")
         comm.resumeRX()
-        logMsg(1, "CON: enabled RX events.")
+        logMsg(MessageType.Received, "CON: enabled RX events.")
     End Sub
 
     Public Sub stopContinuosRxData()
-        logMsg(1, "CON: stop RX events")
+        logMsg(MessageType.Received, "CON: stop RX events")
         comm.pauseRX()
-        logMsg(1, "CON: disabled RX events.")
+        logMsg(MessageType.Received, "CON: disabled RX events.")
     End Sub
 
     Public Property status() As Integer
@@ -249,7 +249,7 @@ Public Class frmConnectAudioGen
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         ' End stops the process at once, so the port is closed first.
         comm.ClosePort()
-        logMsg(0, "CON: exit")
+        logMsg(MessageType.Info, "CON: exit")
         End
     End Sub
 
@@ -285,7 +285,7 @@ Public Class frmConnectAudioGen
 
     Private Sub btnContinue_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
         Me.Visible = False
-        logMsg(0, "CON: continue OFF LINE")
+        logMsg(MessageType.Info, "CON: continue OFF LINE")
     End Sub
 
     Private Sub tmrVisible_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrVisible.Tick

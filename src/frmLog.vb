@@ -71,29 +71,29 @@ Public Class frmLog
         End If
         ' Log a banner
         Log.logTitle("-----")
-        Log.logMsg(0, "===> " & S)
+        Log.logMsg(MessageType.Info, "===> " & S)
 
         Log.logTitle("System")
-        Log.logMsg(0, msgSt & " v" & _
+        Log.logMsg(MessageType.Info, msgSt & " v" & _
                    My.Computer.Info.OSVersion & "].")
-        Log.logMsg(0, "LOG: Stopwacth high resolution [" & _
+        Log.logMsg(MessageType.Info, "LOG: Stopwacth high resolution [" & _
                     (System.Diagnostics.Stopwatch.IsHighResolution).ToString _
                     & "].")
         ' Log standard params
-        Log.logMsg(0, "LOG: " & lblLogFile.Text)
-        Log.logMsg(0, "LOG: Windows path [" & _
+        Log.logMsg(MessageType.Info, "LOG: " & lblLogFile.Text)
+        Log.logMsg(MessageType.Info, "LOG: Windows path [" & _
                   DetectFramework.WindowsPath & "].")
-        Log.logMsg(0, "LOG: .Net Framework [" & _
+        Log.logMsg(MessageType.Info, "LOG: .Net Framework [" & _
                 DetectFramework.FrameworkVersion & "].")
-        Log.logMsg(0, "LOG: S/W [" & S & "] vers. [" & CURRENT_SW & "].")
-        Log.logMsg(0, "LOG: Logging alive messages [" & _
+        Log.logMsg(MessageType.Info, "LOG: S/W [" & S & "] vers. [" & CURRENT_SW & "].")
+        Log.logMsg(MessageType.Info, "LOG: Logging alive messages [" & _
                     CommonFunctions.flagAliveMsg.ToString() & "].")
-        Log.logMsg(0, "LOG: Logging verbose messages [" & _
+        Log.logMsg(MessageType.Info, "LOG: Logging verbose messages [" & _
                     chbMsgVerbose.Checked.ToString() & "].")
-        Log.logMsg(0, "LOG: Application messaging: [" & _
+        Log.logMsg(MessageType.Info, "LOG: Application messaging: [" & _
                     reg.registryRead("Net", "EnableMessaging", _
                                      False).ToString() & "].")
-        Log.logMsg(0, "LOG: Application caption: [" + _
+        Log.logMsg(MessageType.Info, "LOG: Application caption: [" + _
                     reg.registryRead("Net", "ApplicationWindowText", _
                                      "audiogenerator ReceiveMsg") + "].")
     End Sub
@@ -128,12 +128,12 @@ Public Class frmLog
     End Sub
 
     Private Sub SetDisplayText(ByVal newText As String, ByVal msgType As Integer)
-        If msgType = 5 Then
+        If msgType = MessageType.Fatal Then
             lbHex.ForeColor = Color.Red 'set text color to red color
             MsgBox(newText, MsgBoxStyle.OkOnly, "FATAL ERROR")
         End If
 
-        If chbMsgVerbose.Checked AndAlso msgType = 2 Then newText = findCMD(newText)
+        If chbMsgVerbose.Checked AndAlso msgType = MessageType.Sent Then newText = findCMD(newText)
         ' The first 11 characters are dropped only after any verbose substitution, so findCMD
         ' works on the full text. For a 30-character line, the list shows characters 12 to 30.
         newText = Mid(newText, 12)
@@ -155,24 +155,24 @@ Public Class frmLog
             TMPST &= StPort & " "
         Next
         lbPort.Refresh()
-        log.logMsg(0, "LOG: Port list [" & TMPST & "].")
+        log.logMsg(MessageType.Info, "LOG: Port list [" & TMPST & "].")
     End Sub
 
     Private Sub btnStartStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStartStop.Click
         ' The stop notice is logged before the caption changes and the restart notice after, so
         ' displayMsg drops neither.
         If btnStartStop.Text = "Stop" Then
-            log.logMsg(0, "LOG: Log window update stopped.")
+            log.logMsg(MessageType.Info, "LOG: Log window update stopped.")
             btnStartStop.Text = "Start"
         Else
             btnStartStop.Text = "Stop"
-            log.logMsg(0, "LOG: Log window update restarted.")
+            log.logMsg(MessageType.Info, "LOG: Log window update restarted.")
         End If
     End Sub
 
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         lbHex.Items.Clear()
-        log.logMsg(0, "LOG: Log window cleared.")
+        log.logMsg(MessageType.Info, "LOG: Log window cleared.")
     End Sub
 
     Private Sub btnTestCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTestCmd.Click
@@ -186,13 +186,13 @@ Public Class frmLog
     Private Sub chbAliveMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbMsgAlive.Click
         CommonFunctions.flagAliveMsg = chbMsgAlive.Checked
         reg.registryWrite("Main", "DebugAliveMsg", CommonFunctions.flagAliveMsg)
-        log.logMsg(0, "LOG: Logging alive messages [" & _
+        log.logMsg(MessageType.Info, "LOG: Logging alive messages [" & _
                     CommonFunctions.flagAliveMsg.ToString() & "].")
     End Sub
 
     Private Sub chbMsgVerbose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chbMsgVerbose.Click
         reg.registryWrite("Main", "DebugVerboseMsg", chbMsgVerbose.Checked)
-        log.logMsg(0, "LOG: Logging verbose messages [" & _
+        log.logMsg(MessageType.Info, "LOG: Logging verbose messages [" & _
                     chbMsgVerbose.Checked.ToString() & "].")
 
     End Sub
@@ -265,13 +265,13 @@ Public Class frmLog
         ' Colour comes from character 10 of the shown text, which is character 21 of the logged
         ' text: 3 is blue, 4 red and 9 green. Val gives 0 for a non-digit or an empty string, so
         ' those lines draw black.
-        If Val(Mid(s, 10, 1)) = 3 Then
+        If Val(Mid(s, 10, 1)) = MessageType.Warning Then
             newBrush = Brushes.Blue
         Else
-            If Val(Mid(s, 10, 1)) = 4 Then
+            If Val(Mid(s, 10, 1)) = MessageType.Failure Then
                 newBrush = Brushes.Red
             Else
-                If Val(Mid(s, 10, 1)) = 9 Then
+                If Val(Mid(s, 10, 1)) = MessageType.Title Then
                     newBrush = Brushes.Green
                 Else
                     newBrush = Brushes.Black

@@ -23,7 +23,7 @@ Public Class frmMain
 
         If flagDebug Then
             logTitle("AudioGen program exit.")
-            logMsg(0, "DELAY 2 sec.")
+            logMsg(MessageType.Info, "DELAY 2 sec.")
             System.Threading.Thread.Sleep(1000)
         End If
 
@@ -105,10 +105,10 @@ Public Class frmMain
         If frmConnectAudioGen.status = onLineStatus.onLine Then
             setOnLineLed(onLineStatus.onLine)
             frmConnectAudioGen.startContinuosRxData()
-            logMsg(0, "AudioGen: unit CONNECTED.")
+            logMsg(MessageType.Info, "AudioGen: unit CONNECTED.")
         Else
             setOnLineLed(onLineStatus.offLine)
-            logMsg(3, "AudioGen: unit NOT CONNECTED.")
+            logMsg(MessageType.Warning, "AudioGen: unit NOT CONNECTED.")
         End If
 
         'add event connection lost
@@ -126,7 +126,7 @@ Public Class frmMain
 
         'set off line led
         setOnLineLed(onLineStatus.offLine)
-        logMsg(3, "AudioGen: unit NOT CONNECTED.")
+        logMsg(MessageType.Warning, "AudioGen: unit NOT CONNECTED.")
 
     End Sub
 
@@ -328,7 +328,7 @@ Public Class frmMain
                 'open the file for writing
                 wrFile = New IO.StreamWriter(fileName, False)
 
-                logMsg(0, "Open file: " & fileName & ".")
+                logMsg(MessageType.Info, "Open file: " & fileName & ".")
 
                 'write header
                 wrFile.Write("STEP;VALUE" & vbCrLf)
@@ -345,14 +345,14 @@ Public Class frmMain
                 wrFile.Close()
 
             Catch e As Exception
-                logMsg(4, "Exporting to file: " & fileName & " error: " & e.Message)
+                logMsg(MessageType.Failure, "Exporting to file: " & fileName & " error: " & e.Message)
                 MsgBox("Error exporting the data table." & vbCr & e.Message)
                 Exit Sub
             End Try
 
-            logMsg(0, CommonFunctions.ASSE_X.ToString() & " records written.")
+            logMsg(MessageType.Info, CommonFunctions.ASSE_X.ToString() & " records written.")
 
-            logMsg(0, "Close file: " & fileName & ".")
+            logMsg(MessageType.Info, "Close file: " & fileName & ".")
 
         Catch ex As Exception
             Throw ex
@@ -436,7 +436,7 @@ Public Class frmMain
                     If m.WParam.ToInt32 = &H7 And Not (frmConnectAudioGen.status = onLineStatus.onLine) Then
 
                         'The device configuration of the system has changed.
-                        logMsg(0, "MAIN: AudioGen unit board searching...")
+                        logMsg(MessageType.Info, "MAIN: AudioGen unit board searching...")
 
                         ' start auto connection sub
                         frmConnectAudioGen.tryToConnect()
@@ -444,11 +444,11 @@ Public Class frmMain
                         If frmConnectAudioGen.status = onLineStatus.onLine Then
                             setOnLineLed(onLineStatus.onLine)
                             frmConnectAudioGen.startContinuosRxData()
-                            logMsg(0, "MAIN: AudioGen unit CONNECTED.")
+                            logMsg(MessageType.Info, "MAIN: AudioGen unit CONNECTED.")
                             logTitle("Start Connection executed")
                         Else
                             setOnLineLed(onLineStatus.offLine)
-                            logMsg(4, "MAIN: AudioGen unit Connection failed")
+                            logMsg(MessageType.Failure, "MAIN: AudioGen unit Connection failed")
                         End If
 
                         Exit Sub
@@ -464,7 +464,7 @@ Public Class frmMain
                         ' disconnected
                         frmConnectAudioGen.status = onLineStatus.offLine
                         setOnLineLed(onLineStatus.offLine)
-                        logMsg(0, "MAIN: AudioGen unit OFF LINE.")
+                        logMsg(MessageType.Info, "MAIN: AudioGen unit OFF LINE.")
 
                     End If
 
@@ -513,7 +513,7 @@ Public Class frmMain
                 System.Diagnostics.Process.Start(tmpFileName)
             End If
         Else
-            logMsg(3, "User Guide not found." + vbCrLf + "[" + tmpFileName + "]")
+            logMsg(MessageType.Warning, "User Guide not found." + vbCrLf + "[" + tmpFileName + "]")
             MsgBox("User Manual not found." + vbCrLf + "[" + tmpFileName + "]", MsgBoxStyle.Exclamation, "Audio Generator")
         End If
     End Sub

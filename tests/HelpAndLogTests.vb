@@ -98,9 +98,9 @@ Public Class HelpAndLogTests
         Dim startStop As Button = Forms.frmLog.Controls("btnStartStop")
 
         startStop.PerformClick()
-        Log.logMsg(0, "while stopped")
+        Log.logMsg(MessageType.Info, "while stopped")
         startStop.PerformClick()
-        Log.logMsg(0, "after the start")
+        Log.logMsg(MessageType.Info, "after the start")
         Assert.That(Lines(), Has.None.EndsWith("while stopped"))
         Assert.That(Lines(), Has.Some.EndsWith("after the start"))
 
@@ -138,7 +138,7 @@ Public Class HelpAndLogTests
 
         Forms.frmLog.Close()
         Forms.frmMain.btnClear.PerformClick()
-        Log.logMsg(0, "after the window closed")
+        Log.logMsg(MessageType.Info, "after the window closed")
         CloseAll()
 
         StartDebug(logFolder)
