@@ -180,14 +180,14 @@ Module WaveForm
         Dim ampiezza As Int16 = 127
         Dim buff As Single
         Dim arrayIndex As Integer = 0
-        Dim stop_ As Int16 = 127
+        Dim baseline As Int16 = 127
         Dim full_Tmp As Single
         Dim dataTable(CommonFunctions.ASSE_X) As Byte
         Dim fullPoints As Single = (2 * Math.PI) * nrPeriodi / (ASSE_X - 1)
 
         For i As Integer = 1 To nrPeriodi
             For buff = 0 To (2 * Math.PI) - fullPoints Step fullPoints
-                full_Tmp = Math.Round((Math.Cos(20 * buff) * Math.Sin(buff)) * ampiezza + stop_, 0)
+                full_Tmp = Math.Round((Math.Cos(20 * buff) * Math.Sin(buff)) * ampiezza + baseline, 0)
                 If full_Tmp < 0 Then
                     dataTable(arrayIndex) = 0
                 ElseIf full_Tmp > ASSE_Y Then

@@ -11,7 +11,7 @@ Public Class frmConnectAudioGen
     Public WithEvents comm As SerialHID
     Public Event connectionLost(ByVal sender As Object, ByVal myStatusStr As Object)
 
-    Private Sub frmConnect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmConnectAudioGen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Icon = My.Resources.serialPort
         lblAuthor.Text = "teltatix AudioGen   v01.00"
         ProgressBar1.Visible = False
@@ -283,7 +283,7 @@ Public Class frmConnectAudioGen
 
     End Sub
 
-    Private Sub btnContinue_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
+    Private Sub btnContinue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
         Me.Visible = False
         logMsg(MessageType.Info, "CON: continue OFF LINE")
     End Sub

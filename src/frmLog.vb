@@ -183,7 +183,7 @@ Public Class frmLog
     ''' Click fires after Checked has toggled, and unlike CheckedChanged it does not fire when Load
     ''' sets Checked, so loading never rewrites the registry.
     ''' </summary>
-    Private Sub chbAliveMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbMsgAlive.Click
+    Private Sub chbMsgAlive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbMsgAlive.Click
         CommonFunctions.flagAliveMsg = chbMsgAlive.Checked
         reg.registryWrite("Main", "DebugAliveMsg", CommonFunctions.flagAliveMsg)
         log.logMsg(MessageType.Info, "LOG: Logging alive messages [" & _

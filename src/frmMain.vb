@@ -188,12 +188,12 @@ Public Class frmMain
     ''' missing value defaults to "01.00", so a first run deletes nothing.
     ''' </summary>
     Private Sub updateRegistry()
-        Dim _RegistryVersion As String
+        Dim registryVersion As String
 
         ' get actual registry version from Winform
-        _RegistryVersion = reg.registryRead("Main", "Version", "01.00")
+        registryVersion = reg.registryRead("Main", "Version", "01.00")
 
-        Select Case _RegistryVersion
+        Select Case registryVersion
 
             Case "01.00"
             Case Else
@@ -201,8 +201,8 @@ Public Class frmMain
                 reg.registryDelete(Nothing, Nothing)
 
                 ' write actual registry version 
-                _RegistryVersion = "01.00"
-                reg.registryWrite("Main", "Version", _RegistryVersion)
+                registryVersion = "01.00"
+                reg.registryWrite("Main", "Version", registryVersion)
         End Select
 
     End Sub
@@ -490,7 +490,7 @@ Public Class frmMain
         importTable()
     End Sub
 
-    Private Sub ExportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExport.Click
+    Private Sub mnuExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExport.Click
         exportTable()
     End Sub
 

@@ -26,7 +26,7 @@ Public Class scaleUnitX
         drawScaleX()
     End Sub
 
-    Private Sub scaleFrequency_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub scaleUnitX_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         meWidth = Me.Width
         meHeight = Me.Height
 

@@ -15,7 +15,7 @@ Public Class scaleUnitY
         MyBase.New()
         InitializeComponent()
     End Sub
-    Private Sub scaleLbl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub scaleUnitY_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         meWidth = Me.Width
         meHeight = Me.Height
 
