@@ -244,10 +244,7 @@ Module CommonFunctions
         wait     '= 5
     End Enum
 
-    ''' <summary>
-    ''' The string "False" converts to the Boolean False.
-    ''' </summary>
-    Public flagAliveMsg As Boolean = "False"        'FLAG per GET scheduler
+    Public flagAliveMsg As Boolean = False        'FLAG per GET scheduler
 
     Public TX_TIME As Integer = 0
 

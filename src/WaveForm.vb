@@ -166,7 +166,7 @@ Module WaveForm
         alt = 0
         For i As Single = 0 To ASSE_X
             buff = Math.Sin((i * 2 * Math.PI) / (ASSE_X + 1) * nrPeriodi)
-            dataTable(i) = Math.Round(Math.Round(buff * alt + ASSE_Y / 2, 0))
+            dataTable(i) = Math.Round(buff * alt + ASSE_Y / 2, 0)
             alt += 0.5
         Next
         Return dataTable

@@ -90,7 +90,6 @@ Public Class frmConnectAudioGen
             myStatus = onLineStatus.offLine
             logMsg(MessageType.Info, "CON: testHid exception [" & excp.Message & "].")
             descrFW = ""
-            myStatus = onLineStatus.offLine
             testHid = False
         End Try
 

@@ -15,11 +15,11 @@ Public Class frmMain
             ' A minimized window reports negative coordinates, so the position is saved only when
             ' both are non-negative. Otherwise the form would be restored off screen. Size is
             ' always saved.
-            reg.registryWrite("Status", "MainPosX", CInt(Me.Location.X))
-            reg.registryWrite("Status", "MainPosY", CInt(Me.Location.Y))
+            reg.registryWrite("Status", "MainPosX", Me.Location.X)
+            reg.registryWrite("Status", "MainPosY", Me.Location.Y)
         End If
-        reg.registryWrite("Status", "MainWidth", CInt(Me.Size.Width))
-        reg.registryWrite("Status", "MainHeight", CInt(Me.Size.Height))
+        reg.registryWrite("Status", "MainWidth", Me.Size.Width)
+        reg.registryWrite("Status", "MainHeight", Me.Size.Height)
 
         If flagDebug Then
             logTitle("AudioGen program exit.")

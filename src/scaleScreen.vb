@@ -82,11 +82,7 @@ Public Class scaleScreen
     End Sub
     Private Sub scaleScreen_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         Dim myIncrement As Int16
-        Dim flagString As String
-        Dim graphVtoI As Int16 = 10
-        Dim graphVtoS As Int16 ' Da DB a SINGED
         Dim myNewPos As Single ' X attuale in DataTable
-        Dim myNewVal As Int16 ' Volori attuali in DAtatable
         myMouseButton = e.Button
         If myMousePosition <> e.Location Then ' se mouse si e' spostato fai cose
             If e.Button = MouseButtons.Left Then
@@ -299,9 +295,7 @@ Public Class scaleScreen
         m_BufferBitmap = cacheBM
     End Sub
     Private Sub drawScale(ByVal gMG As Graphics)
-        Dim Pens As New Pen(Color.Red, 1)
         Dim nCounter As Single
-        Dim lineGap As Single
         Dim gridWidth As Single
         Dim gridHeigth As Single
         Dim centerX As Single
@@ -310,7 +304,6 @@ Public Class scaleScreen
         gridWidth = ASSE_X * stepX
         gridHeigth = stepY * ASSE_Y
         ' Linea verticale centrale
-        lineGap = gridWidth / nDivisioniAsseX
         centerX = gridWidth / 2
         ' Griglia verticale
         For nCounter = 0 To gridWidth Step gridWidth / gridType(gridKey).lineV1nr
