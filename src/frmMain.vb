@@ -476,12 +476,8 @@ Public Class frmMain
                 End Try
 
             Case Else
-                Try
-                    ' Let the base form process the message.
-                    MyBase.WndProc(m)
-                Catch ex As Exception
-                    Throw
-                End Try
+                ' Let the base form process the message.
+                MyBase.WndProc(m)
         End Select
 
     End Sub
